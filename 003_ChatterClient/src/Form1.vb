@@ -50,6 +50,22 @@ Public Class Form1
         End Select
     End Sub
 
+    ''' <summary>
+    ''' "/users" carries every name on the server and replaces the user list; any other line is
+    ''' shown in the log.
+    ''' </summary>
+    Private Sub wskClient_DataArrival(ByVal sender As Object, ByVal e As Winsock_Orcas.WinsockDataArrivalEventArgs) Handles wskClient.DataArrival
+        Dim line As String = CStr(Me.wskClient.Get())
+        Dim packet As New DataPacket(line)
+
+        If packet.Command = "users" Then
+            Me.lstUsers.Items.Clear()
+            Me.lstUsers.Items.AddRange(packet(Integer.MaxValue))
+        Else
+            Log(line)
+        End If
+    End Sub
+
     Private Sub wskClient_Disconnected(ByVal sender As Object, ByVal e As System.EventArgs) Handles wskClient.Disconnected
         Me.lstUsers.Items.Clear()
     End Sub
