@@ -184,11 +184,11 @@ Public Class Winsock
     End Sub
 
     Private Sub ReceiveStream(ByVal s As Socket)
-        Dim source As String = CType(s.RemoteEndPoint, IPEndPoint).Address.ToString()
-        Dim reader As New BinaryReader(New NetworkStream(s))
         Dim buffer(BufferSize - 1) As Byte
 
         Try
+            Dim source As String = CType(s.RemoteEndPoint, IPEndPoint).Address.ToString()
+            Dim reader As New BinaryReader(New NetworkStream(s))
             Do
                 If LegacySupport Then
                     Dim count As Integer = s.Receive(buffer)

@@ -1,5 +1,3 @@
-Imports Winsock_Orcas_Single_Demo
-
 ''' <summary>The demo's own Form1, shown and driven through its buttons, on a free port.</summary>
 Public Class DemoTests
     Implements IDisposable
@@ -83,6 +81,7 @@ Public Class DemoTests
             sender.Send(Text.Encoding.UTF8.GetBytes("ping"), 4, "127.0.0.1", form.wskServer.LocalPort)
         End Using
         WaitFor(Function() form.txtServerLog.Text.Contains("Server Received: ping"))
+        Assert.Contains("Server: Data Arrival (127.0.0.1: 4 bytes)", form.txtServerLog.Text)
         Assert.Equal("Listener State: Closed", form.lblLSState.Text)
     End Sub
 

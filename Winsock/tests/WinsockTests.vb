@@ -116,25 +116,4 @@ Public Class WinsockTests
         Assert.Equal(WinsockStates.Closed, p.Server.State)
     End Sub
 
-    <Fact>
-    Public Sub UdpListenReceivesDatagrams()
-        Dim server As New Winsock
-        Dim arrival As WinsockDataArrivalEventArgs = Nothing
-        server.Protocol = WinsockProtocol.UDP
-        server.LocalPort = FreePort()
-        AddHandler server.DataArrival, Sub(s, e) arrival = e
-        RaiseDirectly()
-
-        server.Listen()
-        Assert.Equal(WinsockStates.Listening, server.State)
-        Using sender As New UdpClient()
-            sender.Send(Text.Encoding.UTF8.GetBytes("ping"), 4, "127.0.0.1", server.LocalPort)
-        End Using
-        WaitFor(Function() arrival IsNot Nothing)
-        Assert.Equal("127.0.0.1", arrival.SourceIP)
-        Assert.Equal("ping", server.Get())
-        server.Close()
-        Assert.Equal(WinsockStates.Closed, server.State)
-    End Sub
-
 End Class
