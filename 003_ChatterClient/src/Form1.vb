@@ -19,9 +19,9 @@ Public Class Form1
     End Sub
 
     Private Sub wskClient_ErrorReceived(ByVal sender As Object, ByVal e As Winsock_Orcas.WinsockErrorReceivedEventArgs) Handles wskClient.ErrorReceived
-        Dim frmErr As New frmError
-
-        frmErr.ShowDialog(e.Message, "Chatter Client", String.Concat(e.Function, vbNewLine, e.Details), Me)
+        Using frmErr As New frmError
+            frmErr.ShowDialog(e.Message, "Chatter Client", String.Concat(e.Function, vbNewLine, e.Details), Me)
+        End Using
     End Sub
 
     Private Sub wskClient_StateChanged(ByVal sender As Object, ByVal e As Winsock_Orcas.WinsockStateChangedEventArgs) Handles wskClient.StateChanged
