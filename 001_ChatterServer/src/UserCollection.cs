@@ -1,6 +1,5 @@
 using System;
 using System.Collections;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Chatter_Server
 {
@@ -25,9 +24,9 @@ namespace Chatter_Server
 
             while (x <= Count)
             {
-                if (!HasName(name + StringType.FromInteger(x)))
+                if (!HasName(name + x))
                 {
-                    return name + StringType.FromInteger(x);
+                    return name + x;
                 }
                 x++;
             }
@@ -38,7 +37,7 @@ namespace Chatter_Server
         {
             foreach (User ue in this.Values)
             {
-                if (case_sensitive ? StringType.StrCmp(ue.UserName, name, false) == 0 : StringType.StrCmp(ue.UserName.ToLower(), name.ToLower(), false) == 0)
+                if (case_sensitive ? ue.UserName == name : ue.UserName.ToLower() == name.ToLower())
                 {
                     return ue.wskGUID;
                 }
@@ -52,7 +51,7 @@ namespace Chatter_Server
             // If this returns true, then a user with the same name exists
             foreach (User ue in this.Values)
             {
-                if (StringType.StrCmp(ue.UserName, name, false) == 0)
+                if (ue.UserName == name)
                 {
                     return true;
                 }
